@@ -93,6 +93,10 @@ Partial Public Class clsReportListTemplate
             readPath = p_str_path
         End If
         Me.Open(readPath, False, False, p_bl_setLangSetting)
+        _RCM_CONFIG = New clsRcmConfig(GetVersion)
+        If Not _RCM_CONFIG.GetCount = 0 Then
+            zSetChangeColorColumn()
+        End If
         ' _PATH always receives the default template path, even when p_str_path names another
         ' file.
         _PATH = GetReportListTemplatePath()
