@@ -28,4 +28,35 @@ Public Class RcmTemplateTest
         Assert.ThrowsAny(Of Exception)(Sub() l_rcm.SetCellStringValue("ConfigItem", 2, 2, "x"))
         l_rcm.Close()
     End Sub
+
+    <Fact>
+    Public Sub ColourSettingWithoutColumnsIsRefused()
+        Dim l_str_path As String = CopyOf("RCMTemplate.xlsx")
+        Dim l_rcm As New clsRcmTemplate
+        l_rcm.OpenRCMTemplate(l_str_path)
+        l_rcm.SetSpecialColorChangeData("SpecialColor(1)[x]")
+        l_rcm.save()
+        l_rcm.Close()
+        l_rcm = New clsRcmTemplate
+        Try
+            Assert.Throws(Of clsRcmInvalidSettingException)(Sub() l_rcm.OpenRCMTemplate(l_str_path))
+        Finally
+            l_rcm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ControlStartPositionMustBeDigits()
+        Dim l_rcm As New clsRcmTemplate
+        l_rcm.OpenRCMTemplate(CopyOf("RCMTemplate.xlsx"))
+        Try
+            Assert.Equal(1, l_rcm.GetSpecialColorChangeAdjust())
+            l_rcm.SetSpecialColorChangeData("SpecialColor(x)[3]")
+            Assert.Equal("x", Assert.Throws(Of clsRcmInvalidSettingException)(Sub() l_rcm.GetSpecialColorChangeAdjust()).Message)
+            l_rcm.SetSpecialColorChangeData("SpecialColor[3]")
+            Assert.Throws(Of clsRcmInvalidSettingException)(Sub() l_rcm.GetSpecialColorChangeAdjust())
+        Finally
+            l_rcm.Close()
+        End Try
+    End Sub
 End Class

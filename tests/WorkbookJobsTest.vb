@@ -1,0 +1,52 @@
+''' <summary>
+''' The option control template, the maintenance option workbook and the risk dictionary.
+''' </summary>
+Public Class WorkbookJobsTest
+    Public Sub New()
+        SetUpAsMain()
+    End Sub
+
+    <Fact>
+    Public Sub OptionControlTemplateIsRead()
+        Dim l_optionControl As New clsOptionControlTemplate
+        l_optionControl.OpenOptionControlTemplate()
+        Try
+            Assert.True(l_optionControl.ExistVersionSheet())
+            Assert.Equal("1.0", l_optionControl.GetVersion())
+            Assert.True(l_optionControl.ExistSheet(l_optionControl.GetAssessmentReportSheetName()))
+            Assert.True(l_optionControl.ExistSheet(l_optionControl.GetControlAssessmentSheetName()))
+        Finally
+            l_optionControl.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MainteOptionColourSettingIsReadAndChanged()
+        Dim l_str_path As String = CopyOf("RCMTemplate.xlsx")
+        Dim l_mainteOption As New clsMainteOptionExcelFormat(l_str_path)
+        Assert.Equal("SpecialColor(1)[3,5]", l_mainteOption.GetSpecialColorChangeData())
+        l_mainteOption.SetSpecialColorChangeData("SpecialColor(2)[4]")
+        l_mainteOption.save()
+        l_mainteOption.Close()
+        l_mainteOption = New clsMainteOptionExcelFormat(l_str_path)
+        Assert.Equal("SpecialColor(2)[4]", l_mainteOption.GetSpecialColorChangeData())
+        l_mainteOption.Close()
+    End Sub
+
+    <Fact>
+    Public Sub RiskDictionaryDefinitionsAreReadBothWays()
+        Dim l_riskDictionary As New clsRiskDictionary
+        l_riskDictionary.openDictionary(IO.Path.Combine(Windows.Forms.Application.StartupPath, "data", "RiskDictionary.xlsx"))
+        Try
+            Assert.Equal({3, 3}, {l_riskDictionary.GetStartPosition(), l_riskDictionary.GetColumnCount()})
+            l_riskDictionary.LoadColumnDefinition()
+            Assert.Equal(3, l_riskDictionary.getColNoByControlName("Control"))
+            Assert.Equal("Owner", l_riskDictionary.GetControlNameByColNo(5))
+            Assert.True(l_riskDictionary.exitControl("Risk"))
+            Assert.False(l_riskDictionary.exitControl("Owner2"))
+            Assert.Null(l_riskDictionary.GetControlNameByColNo(4))
+        Finally
+            l_riskDictionary.Close()
+        End Try
+    End Sub
+End Class
