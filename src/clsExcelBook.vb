@@ -270,6 +270,7 @@ Public Class clsExcelBook
         If p_bl_langset Then
             'カルチャー設定取得(日本語環境が必要なため)
             Windows.Forms.Application.CurrentCulture = GetDefaultCultureInfo()
+            _LangSettingNeccesary = True
 
         End If
 

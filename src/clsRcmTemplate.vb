@@ -223,7 +223,7 @@ Partial Public Class clsRcmTemplate
         Dim data As String = GetSpecialColorChangeData()
         Dim strStartChar As String = GetConfig("frmRCMCustomize_beforeControlStartChar")
         Dim strEndChar As String = GetConfig("frmRCMCustomize_afterControlStartChar")
-        If (strStartChar.Length <> 1) Or (strStartChar.Length <> 1) Then
+        If (strStartChar.Length <> 1) Or (strEndChar.Length <> 1) Then
             errMsg = GetMessage("clsRcmTemplate_canNotGetControlstartPosition")
             GoTo skip_sub
         End If

@@ -453,7 +453,7 @@ Public Class Border
     ''' </summary>
     Public WriteOnly Property LineStyle As Integer
         Set(ByVal value As Integer)
-            zSetStyle(If(value = -4142, XLBorderStyleValues.None, XLBorderStyleValues.Thin))
+            zSet(If(value = -4142, XLBorderStyleValues.None, XLBorderStyleValues.Thin), Nothing)
         End Set
     End Property
 
@@ -464,43 +464,44 @@ Public Class Border
         Set(ByVal value As Integer)
             Select Case value
                 Case 1
-                    zSetStyle(XLBorderStyleValues.Hair)
+                    zSet(XLBorderStyleValues.Hair, Nothing)
                 Case -4138
-                    zSetStyle(XLBorderStyleValues.Medium)
+                    zSet(XLBorderStyleValues.Medium, Nothing)
                 Case 4
-                    zSetStyle(XLBorderStyleValues.Thick)
+                    zSet(XLBorderStyleValues.Thick, Nothing)
                 Case Else
-                    zSetStyle(XLBorderStyleValues.Thin)
+                    zSet(XLBorderStyleValues.Thin, Nothing)
             End Select
         End Set
     End Property
 
     Public WriteOnly Property Color As Integer
         Set(ByVal value As Integer)
-            Dim l_color As XLColor = XLColor.FromArgb(value And &HFF, (value >> 8) And &HFF, (value >> 16) And &HFF)
-            Select Case _index
-                Case 7
-                    _range.FirstColumn().Style.Border.LeftBorderColor = l_color
-                Case 8
-                    _range.FirstRow().Style.Border.TopBorderColor = l_color
-                Case 9
-                    _range.LastRow().Style.Border.BottomBorderColor = l_color
-                Case Else
-                    _range.LastColumn().Style.Border.RightBorderColor = l_color
-            End Select
+            zSet(Nothing, XLColor.FromArgb(value And &HFF, (value >> 8) And &HFF, (value >> 16) And &HFF))
         End Set
     End Property
 
-    Private Sub zSetStyle(ByVal p_style As XLBorderStyleValues)
+    ''' <summary>
+    ''' Sets the line style or the colour of this edge; Nothing leaves it as it is.
+    ''' </summary>
+    Private Sub zSet(ByVal p_style As XLBorderStyleValues?, ByVal p_color As XLColor)
         Select Case _index
             Case 7
-                _range.FirstColumn().Style.Border.LeftBorder = p_style
+                Dim l_border As IXLBorder = _range.FirstColumn().Style.Border
+                l_border.LeftBorder = If(p_style, l_border.LeftBorder)
+                l_border.LeftBorderColor = If(p_color, l_border.LeftBorderColor)
             Case 8
-                _range.FirstRow().Style.Border.TopBorder = p_style
+                Dim l_border As IXLBorder = _range.FirstRow().Style.Border
+                l_border.TopBorder = If(p_style, l_border.TopBorder)
+                l_border.TopBorderColor = If(p_color, l_border.TopBorderColor)
             Case 9
-                _range.LastRow().Style.Border.BottomBorder = p_style
+                Dim l_border As IXLBorder = _range.LastRow().Style.Border
+                l_border.BottomBorder = If(p_style, l_border.BottomBorder)
+                l_border.BottomBorderColor = If(p_color, l_border.BottomBorderColor)
             Case Else
-                _range.LastColumn().Style.Border.RightBorder = p_style
+                Dim l_border As IXLBorder = _range.LastColumn().Style.Border
+                l_border.RightBorder = If(p_style, l_border.RightBorder)
+                l_border.RightBorderColor = If(p_color, l_border.RightBorderColor)
         End Select
     End Sub
 End Class

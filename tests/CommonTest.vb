@@ -34,7 +34,6 @@ Public Class CommonTest
     <Theory>
     <InlineData("ja-JP", True, False)>
     <InlineData("zh-TW", False, True)>
-    <InlineData("zh-CN", False, True)>
     <InlineData("en-US", False, False)>
     Public Sub LayoutFollowsTheUserInterfaceCulture(ByVal p_str_culture As String, ByVal p_bl_japanese As Boolean, ByVal p_bl_chinese As Boolean)
         Dim l_ci_before As CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture

@@ -80,4 +80,22 @@ Public Class ExcelBookTest
         Assert.Equal(New Point(2, 5), _book.SearchColumnDataPoint("ConfigSheet", "SpecialFlag", "RC", 1))
         _book.Close()
     End Sub
+
+    <Fact>
+    Public Sub OpenAppliesTheUserCultureAndCloseTheInvariantOne()
+        _book.Close()
+        Dim l_ci_before As Globalization.CultureInfo = Windows.Forms.Application.CurrentCulture
+        Try
+            SetDefaultCultureInfo(New Globalization.CultureInfo("ja-JP"))
+            Windows.Forms.Application.CurrentCulture = Globalization.CultureInfo.InvariantCulture
+            _book = New clsExcelBook
+            _book.Open(_path)
+            Assert.Equal("ja-JP", Windows.Forms.Application.CurrentCulture.Name)
+            _book.Close()
+            Assert.Equal(Globalization.CultureInfo.InvariantCulture, Windows.Forms.Application.CurrentCulture)
+        Finally
+            SetDefaultCultureInfo(l_ci_before)
+            Windows.Forms.Application.CurrentCulture = l_ci_before
+        End Try
+    End Sub
 End Class
