@@ -23,6 +23,7 @@ Public Class ExcelBookTest
         Assert.False(_book.IsSheetVisible("RCM"))
         _book.CopySheetFromFile(CopyOf("SOxOptionControl.xlsm"), "AssessmentReport", "RCM copy")
         _book.DeleteSheet("Narratives")
+        _book.SelectSheet("Cover")
         _book.save()
         _book.Close()
         _book = New clsExcelBook
@@ -31,6 +32,9 @@ Public Class ExcelBookTest
         Assert.False(_book.ExistSheet("Narratives"))
         Assert.Equal("AssessmentReport", _book.GetCellStringValue("AssessmentReport", 1, 1))
         _book.Close()
+        Using l_saved As New XLWorkbook(_path)
+            Assert.True(l_saved.Worksheet("Cover").TabActive)
+        End Using
     End Sub
 
     <Fact>
