@@ -35,6 +35,7 @@ Public Class frmMainMenu
     ''' p_fnc_read returns for it. Errors are shown and logged as Main does.
     ''' </summary>
     Private Sub zShow(ByVal p_str_defaultPath As String, ByVal p_fnc_read As Func(Of String, String))
+        clsLogger.getInstance.WritLog(clsLogger.logMode._start)
         Using l_dlg As New OpenFileDialog
             If IO.Directory.Exists(p_str_defaultPath) Then
                 l_dlg.InitialDirectory = p_str_defaultPath
@@ -42,16 +43,16 @@ Public Class frmMainMenu
                 l_dlg.InitialDirectory = IO.Path.GetDirectoryName(p_str_defaultPath)
                 l_dlg.FileName = IO.Path.GetFileName(p_str_defaultPath)
             End If
-            If l_dlg.ShowDialog(Me) <> DialogResult.OK Then
-                Exit Sub
+            If l_dlg.ShowDialog(Me) = DialogResult.OK Then
+                Try
+                    _txt_result.Text = p_fnc_read(l_dlg.FileName)
+                Catch ex As Exception
+                    clsLogger.getInstance.WritLog(GetType(frmMainMenu).Name, "zShow", ex.ToString, clsLogger.logMode._error)
+                    MsgBox(GetMessage("UnexpectedError") & vbNewLine & ex.Message, MsgBoxStyle.Critical, CG_SOX_PLUS_WARNING_DAILOG_TITLE)
+                End Try
             End If
-            Try
-                _txt_result.Text = p_fnc_read(l_dlg.FileName)
-            Catch ex As Exception
-                clsLogger.getInstance.WritLog(GetType(frmMainMenu).Name, "zShow", ex.ToString, clsLogger.logMode._error)
-                MsgBox(GetMessage("UnexpectedError") & vbNewLine & ex.Message, MsgBoxStyle.Critical, CG_SOX_PLUS_WARNING_DAILOG_TITLE)
-            End Try
         End Using
+        clsLogger.getInstance.WritLog(clsLogger.logMode._end)
     End Sub
 
     ''' <summary>

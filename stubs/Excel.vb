@@ -305,10 +305,7 @@ Public Class Range
         End Get
     End Property
 
-    Public Property NumberFormatLocal As String
-        Get
-            Return _range.FirstCell().Style.NumberFormat.Format
-        End Get
+    Public WriteOnly Property NumberFormatLocal As String
         Set(ByVal value As String)
             _range.Style.NumberFormat.Format = value
         End Set
@@ -358,10 +355,7 @@ Public Class Range
         End Set
     End Property
 
-    Public Property MergeCells As Boolean
-        Get
-            Return _range.IsMerged()
-        End Get
+    Public WriteOnly Property MergeCells As Boolean
         Set(ByVal value As Boolean)
             If value Then _range.Merge() Else _range.Unmerge()
         End Set
