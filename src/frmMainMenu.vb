@@ -99,9 +99,10 @@ Public Class frmMainMenu
         Dim l_optionControl As New clsOptionControlTemplate
         Try
             l_optionControl.OpenOptionControlTemplate(p_str_path)
-            Return zList("frmMainMenu_versionSheet", l_optionControl.ExistVersionSheet, "frmMainMenu_version", l_optionControl.GetVersion,
-                         "frmMainMenu_assessmentReportSheet", l_optionControl.GetAssessmentReportSheetName,
-                         "frmMainMenu_controlAssessmentSheet", l_optionControl.GetControlAssessmentSheetName)
+            Dim l_str_text As String = zList("frmMainMenu_versionSheet", l_optionControl.ExistVersionSheet)
+            If l_optionControl.ExistVersionSheet Then l_str_text &= zList("frmMainMenu_version", l_optionControl.GetVersion)
+            Return l_str_text & zList("frmMainMenu_assessmentReportSheet", l_optionControl.GetAssessmentReportSheetName,
+                                      "frmMainMenu_controlAssessmentSheet", l_optionControl.GetControlAssessmentSheetName)
         Finally
             l_optionControl.Close()
         End Try

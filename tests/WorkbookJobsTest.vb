@@ -21,6 +21,20 @@ Public Class WorkbookJobsTest
     End Sub
 
     <Fact>
+    Public Sub MainWindowListsOptionControlWorkbookWithoutVersionSheet()
+        Dim l_str_path As String = CopyOf("SOxOptionControl.xlsm")
+        Dim l_optionControl As New clsOptionControlTemplate
+        l_optionControl.OpenOptionControlTemplate(l_str_path)
+        l_optionControl.DeleteSheet("Version")
+        l_optionControl.save()
+        l_optionControl.Close()
+        Dim l_str_text As String = CStr(GetType(frmMainMenu).GetMethod("zReadOptionControlTemplate",
+            Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New frmMainMenu, {l_str_path}))
+        Assert.Equal({"Version sheet present: False", "Assessment report sheet: AssessmentReport",
+                      "Control assessment sheet: ControlAssessment"}, l_str_text.Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries))
+    End Sub
+
+    <Fact>
     Public Sub MainteOptionColourSettingIsReadAndChanged()
         Dim l_str_path As String = CopyOf("RCMTemplate.xlsx")
         Dim l_mainteOption As New clsMainteOptionExcelFormat(l_str_path)
