@@ -319,6 +319,7 @@ Public Class clsExcelBook
         _excelBook = lObj_excelBook
         _excelSheets = lObj_excelSheets
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
+        Return True
     End Function
 
     ''' <summary>
@@ -444,6 +445,22 @@ Public Class clsExcelBook
         End If
         Return retVal
     End Function
+
+    ''' <summary>
+    ''' Releases and drops the cached Cells object and ranges of a sheet whose rows moved or which
+    ''' was deleted, so that later calls get them afresh.
+    ''' </summary>
+    ''' <param name="p_str_sheetName">シート名</param>
+    Private Sub zClearSheetCache(ByVal p_str_sheetName As String)
+        For Each lStr_key As String In New ArrayList(_excelRangeHash.Keys)
+            If lStr_key.StartsWith(p_str_sheetName & "_") Then
+                zComObjectRelease(_excelRangeHash(lStr_key))
+                _excelRangeHash.Remove(lStr_key)
+            End If
+        Next
+        zComObjectRelease(_excelCellsHash(p_str_sheetName))
+        _excelCellsHash.Remove(p_str_sheetName)
+    End Sub
 #Region "相対参照Sheet取得"
     ''' <summary>
     ''' Sheetの取得
@@ -596,8 +613,14 @@ Public Class clsExcelBook
         Dim lObj_array(,) As Object = Nothing
         If lObj_range IsNot Nothing Then
             ' Excel returns a 1-based two-dimensional array for a multi-cell range. A single cell
-            ' gives a scalar that cannot be stored in Object(,).
-            lObj_array = lObj_range.Value
+            ' gives a scalar, which is put in a 1-based 1x1 array.
+            Dim lObj_value As Object = lObj_range.Value
+            If TypeOf lObj_value Is Object(,) Then
+                lObj_array = lObj_value
+            Else
+                lObj_array = Array.CreateInstance(GetType(Object), New Integer() {1, 1}, New Integer() {1, 1})
+                lObj_array(1, 1) = lObj_value
+            End If
         End If
 
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
@@ -620,7 +643,7 @@ Public Class clsExcelBook
     Private Function zGetRange(ByVal p_str_sheetname As String, ByVal p_int_rowFrom As Integer, ByVal p_int_columnFrom As Integer, ByVal p_int_rowTo As Integer, ByVal p_int_columnTo As Integer) As Object
         Dim lObj_range As Object
         ' Rectangles are cached under "sheet_rowFrom_columnFrom_rowTo_columnTo"; single cells use
-        ' "sheet_row_column" in the other overload. Entries stay until Close.
+        ' "sheet_row_column" in the other overload. Entries stay until Close or zClearSheetCache.
         If _excelRangeHash.Contains(p_str_sheetname & "_" & p_int_rowFrom & "_" & p_int_columnFrom & "_" & p_int_rowTo & "_" & p_int_columnTo) Then
             lObj_range = _excelRangeHash.Item(p_str_sheetname & "_" & p_int_rowFrom & "_" & p_int_columnFrom & "_" & p_int_rowTo & "_" & p_int_columnTo)
         Else
@@ -812,7 +835,7 @@ Public Class clsExcelBook
         ' written across that row.
         Dim lObj_rabge As Object = zGetRange(p_str_sheetname, p_int_rowFrom, p_int_columnFrom, p_int_rowFrom, p_int_columnTo)
 
-        For i As Integer = LBound(p_str_values) To UBound(p_str_values) - 1
+        For i As Integer = LBound(p_str_values) To UBound(p_str_values)
             '指定のサイズを超えた場合ハッシュへ
             If Not p_str_values(i) Is Nothing Then
                 ' Entries longer than _arrayMaxLength (900) characters are blanked for the bulk
@@ -839,6 +862,8 @@ Public Class clsExcelBook
         End If
 
         zComObjectRelease(lObj_rabge)
+        ' The released range is dropped from the cache, so a later call gets it afresh.
+        _excelRangeHash.Remove(p_str_sheetname & "_" & p_int_rowFrom & "_" & p_int_columnFrom & "_" & p_int_rowFrom & "_" & p_int_columnTo)
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
         Return retVal
     End Function
@@ -1112,10 +1137,11 @@ Public Class clsExcelBook
     Friend Sub DeleteSheet(ByVal p_str_sheetName As String)
         Dim lObj_sheet As Object = zGetSheet(p_str_sheetName)
         If lObj_sheet IsNot Nothing Then
-            ' Removed from the cache after the delete. A missing sheet does nothing.
+            ' Removed from the caches after the delete. A missing sheet does nothing.
             lObj_sheet.delete()
             zComObjectRelease(lObj_sheet)
             _excelSheetHash.Remove(p_str_sheetName)
+            zClearSheetCache(p_str_sheetName)
 
         End If
 
@@ -1135,8 +1161,10 @@ Public Class clsExcelBook
         Dim lObj_sheet As Object = zGetSheet(p_str_sheetName)
 
         If lObj_sheet IsNot Nothing Then
-            ' Rows below move up. A missing sheet does nothing.
+            ' Rows below move up, and the cached ranges of the sheet with them, so those are
+            ' dropped. A missing sheet does nothing.
             lObj_sheet.rows(p_int_row).delete()
+            zClearSheetCache(p_str_sheetName)
         End If
 
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
@@ -1180,10 +1208,9 @@ Public Class clsExcelBook
         obj_new.visible = True
 
         Dim obj_target As Object = zGetSheet(p_str_sheetName)
-        Dim Bol_targetSheetVisible As Boolean
-        ' When no sheet named p_str_sheetName exists, Bol_targetSheetVisible keeps its default
-        ' False, so the new copy ends up hidden. When it exists, the copy takes over its
-        ' visibility.
+        Dim Bol_targetSheetVisible As Boolean = True
+        ' When no sheet named p_str_sheetName exists, the new copy stays visible. When it exists,
+        ' the copy takes over its visibility.
         If obj_target IsNot Nothing Then
 
 
@@ -1193,6 +1220,7 @@ Public Class clsExcelBook
             ' DisplayAlerts False.
             obj_target.delete()
             _excelSheetHash.Remove(p_str_sheetName)
+            zClearSheetCache(p_str_sheetName)
             obj_target = Nothing
 
         End If
@@ -1220,9 +1248,11 @@ Public Class clsExcelBook
         clsLogger.getInstance.WritLog(clsLogger.logMode._start)
 
         Dim lObj_sheet As Object = zGetSheet(p_str_sheetName)
-        ' Copy without a destination puts the column A cells of these rows on the clipboard.
+        ' Copy without a destination puts the entire rows on the clipboard, for PasteRow.
         Dim lObj_range As Object = lObj_sheet.range("A" & p_int_startRow & ":A" & p_int_EndRow)
-        lObj_range.copy()
+        Dim lObj_rows As Object = lObj_range.entirerow
+        lObj_rows.copy()
+        zComObjectRelease(lObj_rows)
         zComObjectRelease(lObj_range)
 
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
@@ -1268,7 +1298,7 @@ Public Class clsExcelBook
 
                             PasteRow(p_str_targetSheet, p_int_targetRow)
                             Try
-                                lo_targetSheet_Cell = zGetSheet(p_str_targetSheet).range("A" & p_int_startRow & ":A" & p_int_EndRow)
+                                lo_targetSheet_Cell = zGetSheet(p_str_targetSheet).range("A" & p_int_targetRow & ":A" & (p_int_targetRow + p_int_EndRow - p_int_startRow))
                                 Try
                                     lo_targetSheet_cell_rows = lo_targetSheet_Cell.entirerow
                                     lo_targetSheet_cell_rows.hidden = True
@@ -1335,6 +1365,8 @@ Public Class clsExcelBook
         ' rows.
         lObj_rows.insert(shift:=xlDown)
         zComObjectRelease(lObj_rows)
+        ' Cached ranges of the sheet moved down with their cells, so they are dropped.
+        zClearSheetCache(p_str_sheetName)
 
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
 

@@ -67,5 +67,6 @@ Public Class clsMainteOptionExcelFormat
                             _specialColorCellXPosition,
                             p_str_value)
         clsLogger.getInstance().WritLog(clsLogger.logMode._end)
+        Return True
     End Function
 End Class

@@ -39,7 +39,6 @@ Public Class clsProcess
             End If
             clsLogger.getInstance().WritLog(clsLogger.logMode._end)
         End Try
-        clsLogger.getInstance().WritLog(clsLogger.logMode._end)
         Return l_bl_result
     End Function
 End Class

@@ -129,8 +129,7 @@ Partial Public Class clsRcmTemplate
             zSetChangeColorColumn()
         End If
 
-        ' This records the default template path, even when p_str_path named another file.
-        _PATH = GetRcmTemplatePath()
+        _PATH = template_path
 
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
     End Sub
@@ -249,8 +248,7 @@ Partial Public Class clsRcmTemplate
 skip_sub:
         If errMsg.Equals(String.Empty) Then
         Else
-            ' Every failure path throws with the extracted text, not with errMsg.
-            Throw New clsRcmInvalidSettingException(startPositionString)
+            Throw New clsRcmInvalidSettingException(errMsg)
         End If
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
         ret = alphebetAdjust
@@ -265,6 +263,7 @@ skip_sub:
         Dim loopIndex As Integer
         With p_arr_changeColumns
             Dim addedChangeColorColumn As String
+            Dim adjustedColumns As New ArrayList
             Dim startChar As Char
             Dim endChar As Char
 
@@ -276,7 +275,8 @@ skip_sub:
                 ' Each index is shifted by the start adjustment minus one: index 3 with adjustment
                 ' 5 is written as 7. The adjustment is re-read for every element, and it throws if
                 ' the setting is invalid. An empty list writes nothing between the markers.
-                addedChangeColorColumn = addedChangeColorColumn + CStr(CInt(.Item(loopIndex)) + GetSpecialColorChangeAdjust - 1)
+                adjustedColumns.Add(CInt(.Item(loopIndex)) + GetSpecialColorChangeAdjust - 1)
+                addedChangeColorColumn = addedChangeColorColumn + CStr(adjustedColumns(loopIndex))
                 If Not loopIndex = .Count - 1 Then
                     addedChangeColorColumn = addedChangeColorColumn + ","
                 End If
@@ -293,9 +293,8 @@ skip_sub:
             before = startChar & before & endChar
 
             after = data.Replace(before, addedChangeColorColumn)
-            ' This stores the caller's list instance with the values as passed, not shifted. Later
-            ' changes the caller makes to that list change IsChangeColorColumn results.
-            _CHANGE_COLOR_COLLUMN_INDEXES = p_arr_changeColumns
+            ' This stores the shifted values, as written to the sheet and read back on opening.
+            _CHANGE_COLOR_COLLUMN_INDEXES = adjustedColumns
             SetSpecialColorChangeData(after)
 
         End With
@@ -422,6 +421,9 @@ skip_sub:
         SheetUnprotect(sheetname, _SHEET_PROTECT_PWD)
         SetCellStringValue(sheetname, sheetPositionY, sheetPositionX, targetSetResult)
         SheetProtect(sheetname, _SHEET_PROTECT_PWD)
+        ' The cached marks are dropped, so the getters read the new expression.
+        _RC_KEY_CONTROL_EXPRESSION = Nothing
+        _RC_OTHER_CONTROL_EXPRESSION = Nothing
 
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
     End Sub

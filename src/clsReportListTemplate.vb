@@ -97,9 +97,7 @@ Partial Public Class clsReportListTemplate
         If Not _RCM_CONFIG.GetCount = 0 Then
             zSetChangeColorColumn()
         End If
-        ' _PATH always receives the default template path, even when p_str_path names another
-        ' file.
-        _PATH = GetReportListTemplatePath()
+        _PATH = readPath
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
     End Sub
     ''' <summary>
@@ -201,9 +199,7 @@ Partial Public Class clsReportListTemplate
         End If
 
         If Not result.Equals(String.Empty) Then
-            ' The exception carries the text found between the delimiters, not the message chosen
-            ' above.
-            Throw New clsRcmInvalidSettingException(checkNumericString)
+            Throw New clsRcmInvalidSettingException(result)
         End If
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
         Return controlStartNumber
@@ -223,6 +219,7 @@ Partial Public Class clsReportListTemplate
         Dim resultStr As String
 
         Dim controlNumberCol As ArrayList
+        Dim adjustedColumns As New ArrayList
         Dim index As Integer
 
         controlNumberCol = p_arr_changeColumns
@@ -234,9 +231,10 @@ Partial Public Class clsReportListTemplate
         ' therefore throws here, before anything is written. An empty list leaves nothing between
         ' the start and end characters.
         For index = 0 To controlNumberCol.Count - 1 'Set numeric data through ','
-            ' + binds tighter than &, so the column number is summed before it is appended. For
+            ' Each column number is shifted by the adjustment minus one before it is appended. For
             ' example, columns 2 and 5 with an adjustment of 3 give "4,7".
-            replaceData = replaceData & CInt(controlNumberCol(index)) + GetSpecialColorChangeAdjust() - 1
+            adjustedColumns.Add(CInt(controlNumberCol(index)) + GetSpecialColorChangeAdjust() - 1)
+            replaceData = replaceData & adjustedColumns(index)
             If Not index = controlNumberCol.Count - 1 Then
                 replaceData = replaceData & ","
             End If
@@ -251,8 +249,8 @@ Partial Public Class clsReportListTemplate
         ' Every occurrence of the old bracketed text is replaced, not just the first.
         resultStr = resultStr.Replace(innerControl, replaceData)
 
-        ' The cache keeps the unadjusted numbers, and IsChangeColorColumn compares against these.
-        Me._CHANGE_COLOR_COLLUMN_INDEXES = controlNumberCol
+        ' The cache keeps the adjusted numbers, as written to the sheet and read back on opening.
+        Me._CHANGE_COLOR_COLLUMN_INDEXES = adjustedColumns
 
         SetSpecialColorChangeData(resultStr)
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
@@ -376,6 +374,9 @@ Partial Public Class clsReportListTemplate
         Me.SheetUnprotect(positionSheet, _SHEET_PROTECT_PWD)
         Me.SetCellStringValue(positionSheet, positionY, positionX, changedExpression)
         Me.SheetProtect(positionSheet, _SHEET_PROTECT_PWD)
+        ' The cached marks are dropped, so the getters read the new expression.
+        Me._RC_KEY_CONTROL_EXPRESSION = Nothing
+        Me._RC_OTHER_CONTROL_EXPRESSION = Nothing
 
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
     End Sub

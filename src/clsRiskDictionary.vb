@@ -73,6 +73,7 @@ Public Class clsRiskDictionary
     Public Sub LoadColumnDefinition()
         clsLogger.getInstance().WritLog(clsLogger.logMode._start)
         Me._COLUMN_DEFINITION_HASH.Clear()
+        Me._REVERSE_COLUMN_DEFINITION_HASH.Clear()
         Dim intColumn As Integer
         Dim controlPoint As Point = HorizontalDirectionPointSearch(Me._SHEET_CONFIG, 1, 1, Me._CONTROL_NAME)
         Dim dictionaryPoint As Point = HorizontalDirectionPointSearch(Me._SHEET_CONFIG, 1, 1, Me._RISK_DICTIONARY_COLUMN_NUMBER)

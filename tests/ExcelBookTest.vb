@@ -16,6 +16,11 @@ Public Class ExcelBookTest
     <Fact>
     Public Sub SheetsAreCopiedShownHiddenAndDeleted()
         _book.CopySheet("RCM", "Cover", "RCM copy")
+        Assert.True(_book.IsSheetVisible("RCM copy"))
+        Assert.Equal("RCM", _book.GetCellStringValue("RCM copy", 1, 1))
+        _book.SheetHide("RCM copy")
+        _book.CopySheet("Cover", "RCM", "RCM copy")
+        Assert.Equal("Cover", _book.GetCellStringValue("RCM copy", 1, 1))
         Assert.False(_book.IsSheetVisible("RCM copy"))
         _book.SheetShow("RCM copy")
         Assert.True(_book.IsSheetVisible("RCM copy"))
@@ -41,13 +46,18 @@ Public Class ExcelBookTest
     Public Sub RowsAndCellsAreWrittenCopiedAndCleared()
         Dim l_str_long As String = New String("x"c, 1000)
         _book.SetRangeArray("RCM", 5, 1, 4, {"a", l_str_long, "c", "d"})
+        Assert.Equal("a", _book.GetRangeArray("RCM", 5, 1, 5, 1)(1, 1))
         _book.CopyRowFromFile(CopyOf("ReportListTemplate.xlsx"), "Version", 1, 1, "RCM", 2)
+        ' Cells read before rows are inserted or deleted are read at their new place afterwards.
+        Assert.Null(_book.GetCellStringValue("RCM", 5, 1))
         _book.CopyRow("RCM", 6, 6)
         _book.PasteRow("RCM", 8)
+        Assert.Equal("a", _book.GetCellStringValue("RCM", 6, 1))
         _book.DeleteRow("RCM", 3)
+        Assert.Null(_book.GetCellStringValue("RCM", 6, 1))
         Assert.Equal({"Version", "1.0"}, {_book.GetCellStringValue("RCM", 2, 1), _book.GetCellStringValue("RCM", 2, 2)})
         Assert.Equal({"a", l_str_long, "d"}, {_book.GetCellStringValue("RCM", 5, 1), _book.GetCellStringValue("RCM", 5, 2), _book.GetCellStringValue("RCM", 5, 4)})
-        Assert.Equal("a", _book.GetCellStringValue("RCM", 7, 1))
+        Assert.Equal({"a", "d"}, {_book.GetCellStringValue("RCM", 7, 1), _book.GetCellStringValue("RCM", 7, 4)})
         Assert.Equal(7, _book.GetLastCellRow("RCM"))
         _book.ClearRangeContent("RCM", 5, 1, 5, 4)
         Dim l_arr_cleared As Object(,) = _book.GetRangeArray("RCM", 5, 1, 5, 2)
@@ -72,7 +82,7 @@ Public Class ExcelBookTest
             Assert.Equal("007", l_sheet.Cell(9, 1).GetText())
             Assert.True(l_sheet.Range("A10:C10").IsMerged())
             Assert.Equal(XLBorderStyleValues.Thin, l_sheet.Cell(11, 1).Style.Border.BottomBorder)
-            Assert.True(l_sheet.Row(1).IsHidden)
+            Assert.True(l_sheet.Row(2).IsHidden And Not l_sheet.Row(1).IsHidden)
         End Using
     End Sub
 

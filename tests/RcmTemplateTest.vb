@@ -52,7 +52,7 @@ Public Class RcmTemplateTest
         Try
             Assert.Equal(1, l_rcm.GetSpecialColorChangeAdjust())
             l_rcm.SetSpecialColorChangeData("SpecialColor(x)[3]")
-            Assert.Equal("x", Assert.Throws(Of clsRcmInvalidSettingException)(Sub() l_rcm.GetSpecialColorChangeAdjust()).Message)
+            Assert.Equal(GetMessage("clsRcmTemplate_invalidControlstartPosition"), Assert.Throws(Of clsRcmInvalidSettingException)(Sub() l_rcm.GetSpecialColorChangeAdjust()).Message)
             l_rcm.SetSpecialColorChangeData("SpecialColor[3]")
             Assert.Throws(Of clsRcmInvalidSettingException)(Sub() l_rcm.GetSpecialColorChangeAdjust())
         Finally

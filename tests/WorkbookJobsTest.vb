@@ -39,7 +39,7 @@ Public Class WorkbookJobsTest
         Dim l_str_path As String = CopyOf("RCMTemplate.xlsx")
         Dim l_mainteOption As New clsMainteOptionExcelFormat(l_str_path)
         Assert.Equal("SpecialColor(1)[3,5]", l_mainteOption.GetSpecialColorChangeData())
-        l_mainteOption.SetSpecialColorChangeData("SpecialColor(2)[4]")
+        Assert.True(l_mainteOption.SetSpecialColorChangeData("SpecialColor(2)[4]"))
         l_mainteOption.save()
         l_mainteOption.Close()
         l_mainteOption = New clsMainteOptionExcelFormat(l_str_path)
@@ -53,6 +53,7 @@ Public Class WorkbookJobsTest
         l_riskDictionary.openDictionary(IO.Path.Combine(Windows.Forms.Application.StartupPath, "data", "RiskDictionary.xlsx"))
         Try
             Assert.Equal({3, 3}, {l_riskDictionary.GetStartPosition(), l_riskDictionary.GetColumnCount()})
+            l_riskDictionary.LoadColumnDefinition()
             l_riskDictionary.LoadColumnDefinition()
             Assert.Equal(3, l_riskDictionary.getColNoByControlName("Control"))
             Assert.Equal("Owner", l_riskDictionary.GetControlNameByColNo(5))
