@@ -115,48 +115,48 @@ Public Class clsDistributionInfo
     ''' 作成日を設定します
     ''' </summary>
     ''' <param name="p_str_create">設定する作成日</param>
-    Private Function zSetCreateDate(p_str_create As String) As String
+    Private Sub zSetCreateDate(p_str_create As String)
         ' Only the constructors call this setter. It does not run again once the object is built.
         createDate = p_str_create
-    End Function
+    End Sub
 
     ''' <summary>
     ''' 配送ファイル作成者を設定します
     ''' </summary>
     ''' <param name="p_str_creator">設定する配送ファイル作成者</param>
-    Private Function zSetCreator(p_str_creator As String) As String
+    Private Sub zSetCreator(p_str_creator As String)
         creator = p_str_creator
-    End Function
+    End Sub
 
     ''' <summary>
     ''' コメントを設定します
     ''' </summary>
     ''' <param name="p_str_comment">設定するコメント</param>
-    Private Function zSetComment(p_str_comment As String) As String
+    Private Sub zSetComment(p_str_comment As String)
         comment = p_str_comment
-    End Function
+    End Sub
 
     ''' <summary>
     ''' 配送先ディレクトリを設定します
     ''' </summary>
     ''' <param name="p_str_distributionFolder">設定する配送先ディレクトリ</param>
-    Private Function zSetDistributionFolder(p_str_distributionFolder As String) As String
+    Private Sub zSetDistributionFolder(p_str_distributionFolder As String)
         distributionFolder = p_str_distributionFolder
-    End Function
+    End Sub
 
     ''' <summary>
     ''' ギャラリーリストを設定します
     ''' </summary>
     ''' <param name="p_str_gallery">設定するギャラリーリスト</param>
-    Private Function zSetGallery(p_str_gallery As String) As String
+    Private Sub zSetGallery(p_str_gallery As String)
         gallery = p_str_gallery
-    End Function
+    End Sub
 
     ''' <summary>
     ''' テンプレートリストを設定します
     ''' </summary>
     ''' <param name="p_str_template">設定するテンプレートリスト</param>
-    Private Function zSetTemplate(p_str_template As String) As String
+    Private Sub zSetTemplate(p_str_template As String)
         template = p_str_template
-    End Function
+    End Sub
 End Class

@@ -1112,11 +1112,11 @@ Public Class clsExcelBook
     ''' <param name="p_str_sheetname">結合するシート名</param>
     ''' <param name="p_int_rowFrom">開始の行番号</param>
     ''' <remarks></remarks>
-    Friend Function RangeMerge(ByVal p_str_sheetname As String, _
-                               ByVal p_int_rowFrom As Integer, _
-                               ByVal p_int_columnFrom As Integer, _
-                               ByVal p_int_rowTo As Integer, _
-                               ByVal p_int_columnTo As Integer) As Object(,)
+    Friend Sub RangeMerge(ByVal p_str_sheetname As String, _
+                          ByVal p_int_rowFrom As Integer, _
+                          ByVal p_int_columnFrom As Integer, _
+                          ByVal p_int_rowTo As Integer, _
+                          ByVal p_int_columnTo As Integer)
 
         clsLogger.getInstance.WritLog(clsLogger.logMode._start)
 
@@ -1127,7 +1127,7 @@ Public Class clsExcelBook
         End If
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
 
-    End Function
+    End Sub
 
     ''' <summary>
     ''' シートの削除
@@ -1336,8 +1336,6 @@ Public Class clsExcelBook
 
         Finally       'ブックの解放
             If lObj_excelBook IsNot Nothing Then
-                lObj_excelBook.GetType()
-
                 If lObj_excelBook IsNot Nothing Then
                     zComObjectRelease(lObj_excelBook)
                 End If
@@ -1409,7 +1407,7 @@ Public Class clsExcelBook
     ''' <param name="p_int_endRow"></param>
     ''' <param name="p_int_endColumn"></param>
     ''' <remarks></remarks>
-    Public Function ClearRangeContent(ByVal p_str_sheetName As String, ByVal p_int_startRow As Integer, ByVal p_int_startColumn As Integer, ByVal p_int_endRow As Integer, ByVal p_int_endColumn As Integer)
+    Public Sub ClearRangeContent(ByVal p_str_sheetName As String, ByVal p_int_startRow As Integer, ByVal p_int_startColumn As Integer, ByVal p_int_endRow As Integer, ByVal p_int_endColumn As Integer)
 
         clsLogger.getInstance.WritLog(clsLogger.logMode._start)
 
@@ -1420,7 +1418,7 @@ Public Class clsExcelBook
 
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
 
-    End Function
+    End Sub
 
     ''' <summary>
     ''' Save As ファイル

@@ -116,8 +116,7 @@ Public Class clsLogger
                       ByVal p_str_message As String,
                       ByVal p_log_mode As logMode)
         ' One timestamp is shared by both files so that matching entries line up.
-        Dim l_dt_now As Date = Now
-        Dim str_now As String = l_dt_now.ToString()
+        Dim str_now As String = Now.ToString()
 
         ' A non-empty message starts on its own line below the header.
         If p_str_message <> String.Empty Then
@@ -208,7 +207,7 @@ Public Class clsLogger
         Finally
             If _stream_writer IsNot Nothing Then
 
-                CType(_stream_writer, IDisposable).Dispose()
+                _stream_writer.Dispose()
 
             End If
         End Try
@@ -221,7 +220,7 @@ Public Class clsLogger
         Finally
             If _stream_errWriter IsNot Nothing Then
 
-                CType(_stream_errWriter, IDisposable).Dispose()
+                _stream_errWriter.Dispose()
 
             End If
         End Try

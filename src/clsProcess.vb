@@ -17,7 +17,6 @@ Public Class clsProcess
         Dim l_pc_activeProcess As System.Diagnostics.Process
         clsLogger.getInstance().WritLog(clsLogger.logMode._start)
         Dim l_bl_result As Boolean = False
-        Dim l_str_fileName As String = p_str_fileName
 
         Try
             Try

@@ -30,11 +30,10 @@ Public Class clsRcmConfig
         For i = 0 To l_cn_xmlData.Count - 1
             ' Versions are compared by their extracted digits, using the first attribute of each
             ' RCMTemplate. Every matching template is merged into the same table.
-            If ExtractNumber(l_cn_xmlData.Item(i).Attributes.Item(0).InnerText).Equals(ExtractNumber(p_str_version)) Then
+            If ExtractNumber(l_cn_xmlData.Item(i).Attributes.Item(0).InnerText).Equals(l_str_versionNumber) Then
                 l_cn_xmlTmp = l_cn_xmlData.Item(i).ChildNodes
 
                 For j = 0 To l_cn_xmlTmp.Count - 1
-                    l_cn_xmlTmp.Item(j)
                     l_str_nodeName = l_cn_xmlTmp.Item(j).Attributes.Item(0).InnerText 'GROUP_NAME属性を取得
                     l_str_nodeData = l_cn_xmlTmp.Item(j).ChildNodes.Item(0).InnerText 'ITEM_NAME要素を取得
 

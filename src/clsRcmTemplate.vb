@@ -190,7 +190,6 @@ Partial Public Class clsRcmTemplate
         clsLogger.getInstance.WritLog(clsLogger.logMode._start)
         Dim point As Drawing.Point
         Dim val As String
-        Dim ret As String
         ' Both Nothing and empty force a read from the config sheet. Only a non-empty cached value
         ' skips it.
         If _SPECIAL_COLOR_CHANGE Is Nothing Then
@@ -206,14 +205,12 @@ Partial Public Class clsRcmTemplate
         End If
 
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
-        ret = val
-        Return ret
+        Return val
     End Function
     ''' <summary>save記録内容の開始位置より、開始調整"A"
     ''' </summary>
     ''' <returns>開始調整"A"</returns>
     Public Function GetSpecialColorChangeAdjust() As Integer
-        Dim ret As Integer
         Dim AlphabetStart As Char
         Dim AlphabetEnd As Char
         Dim alphebetAdjust As Integer
@@ -246,13 +243,11 @@ Partial Public Class clsRcmTemplate
             errMsg = GetMessage("clsRcmTemplate_invalidControlstartPosition")
         End If
 skip_sub:
-        If errMsg.Equals(String.Empty) Then
-        Else
+        If Not errMsg.Equals(String.Empty) Then
             Throw New clsRcmInvalidSettingException(errMsg)
         End If
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
-        ret = alphebetAdjust
-        Return ret
+        Return alphebetAdjust
     End Function
     ''' <summary>
     ''' 色変更対象列を設定
@@ -431,7 +426,6 @@ skip_sub:
         clsLogger.getInstance.WritLog(clsLogger.logMode._start)
 
         Dim strCHANGE_COLOR_CLOUMN_INDEX As String
-        Dim errmess = False
         Dim haveSetChangeColumn As Boolean = True
 
 
@@ -444,8 +438,7 @@ skip_sub:
 
         ' VB treats Nothing as equal to an empty string, so an empty cell also skips parsing
         ' without an exception.
-        If data <> Nothing Then
-        Else
+        If data = Nothing Then
             haveSetChangeColumn = False
             GoTo skip_sub
         End If

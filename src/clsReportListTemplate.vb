@@ -387,7 +387,6 @@ Partial Public Class clsReportListTemplate
     ''' </summary>
     Private Sub zSetChangeColorColumn()
         clsLogger.getInstance.WritLog(clsLogger.logMode._start)
-        Dim result As Boolean = False
         Dim changeColorColumnNumberString As String
         Dim controlEnd As String
         Dim controlStart As String

@@ -98,7 +98,7 @@ Public Class clsStartApplication
     Public Shared Sub Application_UnhandledException(ByVal sender As Object, ByVal e As UnhandledExceptionEventArgs)
         Dim ex As Exception = CType(e.ExceptionObject, Exception)
         If Not ex Is Nothing Then
-            Throw CType(e.ExceptionObject, Exception)
+            Throw ex
         End If
     End Sub
 
