@@ -91,11 +91,11 @@ Public Class clsExcelBook
                                        ByVal p_str_sourceSheetName As String, _
                                        ByVal p_str_after As String)
         clsLogger.getInstance.WritLog(clsLogger.logMode._start)
-        Dim lExcel As Object
-        Dim lExcel_obj As Object
+        Dim lExcelAfter As Object
+        Dim lExcelCopy_obj As Object
         Dim lExcelBook_obj As Object = Nothing
         Dim lExcelSheet_obj As Object = Nothing
-        Dim lExcelSheet As Object = Nothing
+        Dim lExcelSheets As Object = Nothing
 
 
         Try
@@ -103,29 +103,29 @@ Public Class clsExcelBook
             ' workbook within one Excel instance.
             lExcelBook_obj = _excelBooks.open(p_str_filePath)
             Try
-                lExcelSheet = lExcelBook_obj.Worksheets
+                lExcelSheets = lExcelBook_obj.Worksheets
                 Try
-                    lExcelSheet_obj = lExcelSheet.item(p_str_sourceSheetName)
+                    lExcelSheet_obj = lExcelSheets.item(p_str_sourceSheetName)
 
-                    lExcel = zGetSheet(p_str_after)
+                    lExcelAfter = zGetSheet(p_str_after)
 
                     'シート移動
-                    lExcelSheet_obj.copy(after:=lExcel)
+                    lExcelSheet_obj.copy(after:=lExcelAfter)
 
                     ' The copy is looked up by the source sheet's name, so this needs the copy to
                     ' keep that name in this workbook.
-                    lExcel_obj = _excelSheets.item(lExcelSheet_obj.name)
+                    lExcelCopy_obj = _excelSheets.item(lExcelSheet_obj.name)
 
                     '保持
-                    _excelSheetHash.Add(lExcelSheet_obj.name, lExcel_obj)
+                    _excelSheetHash.Add(lExcelSheet_obj.name, lExcelCopy_obj)
                 Finally
                     If lExcelSheet_obj IsNot Nothing Then
                         zComObjectRelease(lExcelSheet_obj)
                     End If
                 End Try
             Finally
-                If lExcelSheet IsNot Nothing Then
-                    zComObjectRelease(lExcelSheet)
+                If lExcelSheets IsNot Nothing Then
+                    zComObjectRelease(lExcelSheets)
                 End If
             End Try
 
@@ -227,7 +227,7 @@ Public Class clsExcelBook
     ''' <param name="p_str_sheetName"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function GetAccessdMaxColumn(ByVal p_str_sheetName As String) As Integer
+    Public Function GetAccessedMaxColumn(ByVal p_str_sheetName As String) As Integer
         ' 0 when the sheet was never accessed.
         Dim lInt_maxColumn As Integer = 0
         Dim lHash_maxColumn As Hashtable
@@ -246,7 +246,7 @@ Public Class clsExcelBook
     ''' <param name="p_str_sheetName"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function GetAccessdMinColumn(ByVal p_str_sheetName As String) As Integer
+    Public Function GetAccessedMinColumn(ByVal p_str_sheetName As String) As Integer
         ' 0 when the sheet was never accessed.
         Dim lInt_minColumn As Integer = 0
         Dim lHash_minColumn As Hashtable
@@ -647,23 +647,23 @@ Public Class clsExcelBook
         If _excelRangeHash.Contains(p_str_sheetname & "_" & p_int_rowFrom & "_" & p_int_columnFrom & "_" & p_int_rowTo & "_" & p_int_columnTo) Then
             lObj_range = _excelRangeHash.Item(p_str_sheetname & "_" & p_int_rowFrom & "_" & p_int_columnFrom & "_" & p_int_rowTo & "_" & p_int_columnTo)
         Else
-            Dim lObj_celss As Object
+            Dim lObj_cells As Object
             If _excelCellsHash.Contains(p_str_sheetname) Then
-                lObj_celss = _excelCellsHash(p_str_sheetname)
+                lObj_cells = _excelCellsHash(p_str_sheetname)
             Else
                 Dim lObj_sheet As Object = zGetSheet(p_str_sheetname)
                 If _excelRangeHash.Contains(p_str_sheetname & "_cells") Then
-                    lObj_celss = _excelRangeHash(p_str_sheetname & "_cells")
+                    lObj_cells = _excelRangeHash(p_str_sheetname & "_cells")
                 Else
-                    lObj_celss = lObj_sheet.Cells
+                    lObj_cells = lObj_sheet.Cells
                 End If
 
-                _excelCellsHash.Add(p_str_sheetname, lObj_celss)
+                _excelCellsHash.Add(p_str_sheetname, lObj_cells)
             End If
 
             ' Both corners go through the single-cell overload, so each corner is cached on its
             ' own and extends the accessed bounds. Cells inside the rectangle are not recorded.
-            lObj_range = lObj_celss.range(zGetRange(p_str_sheetname, p_int_rowFrom, p_int_columnFrom), zGetRange(p_str_sheetname, p_int_rowTo, p_int_columnTo))
+            lObj_range = lObj_cells.range(zGetRange(p_str_sheetname, p_int_rowFrom, p_int_columnFrom), zGetRange(p_str_sheetname, p_int_rowTo, p_int_columnTo))
 
             _excelRangeHash.Add(p_str_sheetname & "_" & p_int_rowFrom & "_" & p_int_columnFrom & "_" & p_int_rowTo & "_" & p_int_columnTo, lObj_range)
         End If
@@ -689,19 +689,19 @@ Public Class clsExcelBook
         If _excelRangeHash.Contains(p_str_sheetname & "_" & p_int_row & "_" & p_int_column) Then
             lObj_range = _excelRangeHash.Item(p_str_sheetname & "_" & p_int_row & "_" & p_int_column)
         Else
-            Dim lObj_celss As Object
+            Dim lObj_cells As Object
             If _excelCellsHash.Contains(p_str_sheetname) Then
-                lObj_celss = _excelCellsHash.Item(p_str_sheetname)
+                lObj_cells = _excelCellsHash.Item(p_str_sheetname)
             Else
                 Dim lObj_sheet As Object = zGetSheet(p_str_sheetname)
                 If _excelRangeHash.Contains(p_str_sheetname & "_cells") Then
-                    lObj_celss = _excelRangeHash(p_str_sheetname & "_cells")
+                    lObj_cells = _excelRangeHash(p_str_sheetname & "_cells")
                 Else
-                    lObj_celss = lObj_sheet.Cells
+                    lObj_cells = lObj_sheet.Cells
                 End If
-                _excelCellsHash.Add(p_str_sheetname, lObj_celss)
+                _excelCellsHash.Add(p_str_sheetname, lObj_cells)
             End If
-            lObj_range = lObj_celss(p_int_row, p_int_column)
+            lObj_range = lObj_cells(p_int_row, p_int_column)
 
             _excelRangeHash.Add(p_str_sheetname & "_" & p_int_row & "_" & p_int_column, lObj_range)
         End If
@@ -833,7 +833,7 @@ Public Class clsExcelBook
         Dim retVal As Boolean = False
         ' Single-row range from p_int_columnFrom to p_int_columnTo; the one-dimensional array is
         ' written across that row.
-        Dim lObj_rabge As Object = zGetRange(p_str_sheetname, p_int_rowFrom, p_int_columnFrom, p_int_rowFrom, p_int_columnTo)
+        Dim lObj_range As Object = zGetRange(p_str_sheetname, p_int_rowFrom, p_int_columnFrom, p_int_rowFrom, p_int_columnTo)
 
         For i As Integer = LBound(p_str_values) To UBound(p_str_values)
             '指定のサイズを超えた場合ハッシュへ
@@ -850,8 +850,8 @@ Public Class clsExcelBook
             End If
         Next
 
-        If lObj_rabge IsNot Nothing Then
-            lObj_rabge.Value = p_str_values
+        If lObj_range IsNot Nothing Then
+            lObj_range.Value = p_str_values
 
             Dim lenu As IDictionaryEnumerator = lHash_bigData.GetEnumerator
             Do While lenu.MoveNext
@@ -861,7 +861,7 @@ Public Class clsExcelBook
             retVal = True
         End If
 
-        zComObjectRelease(lObj_rabge)
+        zComObjectRelease(lObj_range)
         ' The released range is dropped from the cache, so a later call gets it afresh.
         _excelRangeHash.Remove(p_str_sheetname & "_" & p_int_rowFrom & "_" & p_int_columnFrom & "_" & p_int_rowFrom & "_" & p_int_columnTo)
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
@@ -1001,11 +1001,11 @@ Public Class clsExcelBook
         Dim ls_Words As String
         ls_Words = p_str_searchString '検索文字
         Dim li_startRow As Integer
-        Dim li_startColum As Integer
+        Dim li_startColumn As Integer
         If p_int_startX < 1 Then
-            li_startColum = 1
+            li_startColumn = 1
         Else
-            li_startColum = p_int_startX
+            li_startColumn = p_int_startX
         End If
         If p_int_startY < 1 Then
             li_startRow = 1
@@ -1016,10 +1016,10 @@ Public Class clsExcelBook
         ' Scans down the column up to row 65536 without trimming, unlike the horizontal search. A
         ' miss returns Point.Empty. Each row read is cached like the horizontal scan.
         For index As Integer = li_startRow To llgMaxRow
-            ls_cellValue = GetCellStringValue(p_str_sheetName, index, li_startColum)
+            ls_cellValue = GetCellStringValue(p_str_sheetName, index, li_startColumn)
             If ls_cellValue IsNot Nothing Then
                 If ls_cellValue.Equals(ls_Words) Then
-                    lP_dataPos = New Point(li_startColum, index)
+                    lP_dataPos = New Point(li_startColumn, index)
                     Exit For
 
                 End If
@@ -1428,26 +1428,26 @@ Public Class clsExcelBook
     ''' <remarks></remarks>
     Public Function saveAsVerUp(ByVal p_strFileFullPath As String) As String
         clsLogger.getInstance.WritLog(clsLogger.logMode._start)
-        Dim p_strNewFileFullPath As String
+        Dim lStr_newFileFullPath As String
         Try
             ' Example: "dir\book.xls" becomes "dir\book", saved as "dir\book.xlsm" when the
             ' workbook has a VBA project, else "dir\book.xlsx".
-            p_strNewFileFullPath = System.IO.Path.GetDirectoryName(p_strFileFullPath) & System.IO.Path.DirectorySeparatorChar & System.IO.Path.GetFileNameWithoutExtension(p_strFileFullPath)
+            lStr_newFileFullPath = System.IO.Path.GetDirectoryName(p_strFileFullPath) & System.IO.Path.DirectorySeparatorChar & System.IO.Path.GetFileNameWithoutExtension(p_strFileFullPath)
             If _excelBook.HasVBProject Then
-                _excelBook.Saveas(p_strNewFileFullPath & ".xlsm", FileFormat:=ExcelFileFormat.OpenXMLWorkbookMacroEnabled)
+                _excelBook.Saveas(lStr_newFileFullPath & ".xlsm", FileFormat:=ExcelFileFormat.OpenXMLWorkbookMacroEnabled)
             Else
-                _excelBook.Saveas(p_strNewFileFullPath & ".xlsx", FileFormat:=ExcelFileFormat.OpenXMLWorkbook)
+                _excelBook.Saveas(lStr_newFileFullPath & ".xlsx", FileFormat:=ExcelFileFormat.OpenXMLWorkbook)
             End If
             ' After SaveAs the workbook is the new file, so its FullName is returned and later
             ' save() calls write there.
-            p_strNewFileFullPath = _excelBook.FullName
+            lStr_newFileFullPath = _excelBook.FullName
         Catch ex As Exception
             clsLogger.getInstance.WritLog(ex.ToString, clsLogger.logMode._error)
             Throw New clsExcelException(GetMessage("clsExcelBook_saveAsVerUpError", Nothing))
 
         End Try
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
-        Return p_strNewFileFullPath
+        Return lStr_newFileFullPath
     End Function
 
 

@@ -17,7 +17,7 @@ Public Class clsMainteOptionExcelFormat
     ''' 黄色以外の行色変更情報のy座標
     ''' </summary>
     ''' <remarks></remarks>
-    Private _specialColorCellyPosition As Integer = 2 '2 : 3行目
+    Private _specialColorCellYPosition As Integer = 2 '2 : 3行目
 
     Private _ConfigItem As String = "ConfigItem"
     Private _VersionSheetName As String = "Version"
@@ -45,7 +45,7 @@ Public Class clsMainteOptionExcelFormat
         Dim l_str_value As String
         ' GetCellStringValue takes the row before the column, so the y position goes first.
         l_str_value = GetCellStringValue(_ConfigSheet,
-                                     _specialColorCellyPosition,
+                                     _specialColorCellYPosition,
                                          _specialColorCellXPosition)
         clsLogger.getInstance().WritLog(clsLogger.logMode._end)
         Return l_str_value
@@ -63,7 +63,7 @@ Public Class clsMainteOptionExcelFormat
         clsLogger.getInstance().WritLog(clsLogger.logMode._start)
         ' Same row-then-column order as the read above.
         SetCellStringValue(_ConfigSheet,
-                            _specialColorCellyPosition,
+                            _specialColorCellYPosition,
                             _specialColorCellXPosition,
                             p_str_value)
         clsLogger.getInstance().WritLog(clsLogger.logMode._end)

@@ -16,7 +16,7 @@ Public Class clsRCMOutputColumnInfo
     ''' Set only by SetSortOrder and SetColumnOrder; the constructor and SetOutputOrder leave it
     ''' unchanged.
     ''' </summary>
-    Private _IS_CHENGED As Boolean = False
+    Private _IS_CHANGED As Boolean = False
 
     ''' <summary>
     ''' Never changed after construction. clsRCMOutputInfo.Add applies CInt to it, so it must be
@@ -199,7 +199,7 @@ Public Class clsRCMOutputColumnInfo
         End If
 
         '値が変更されたことを設定する.
-        _IS_CHENGED = True
+        _IS_CHANGED = True
     End Sub
 
     ''' <summary>
@@ -212,7 +212,7 @@ Public Class clsRCMOutputColumnInfo
         ' compares the value as text.
         _COLUMN_ORDER = p_str_columnOrder
         '値が変更されたことを設定する.
-        _IS_CHENGED = True
+        _IS_CHANGED = True
     End Sub
 
     ''' <summary>
@@ -221,7 +221,7 @@ Public Class clsRCMOutputColumnInfo
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function IsChanged() As Boolean
-        Return _IS_CHENGED
+        Return _IS_CHANGED
     End Function
 
     ''' <summary>

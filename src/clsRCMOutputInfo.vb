@@ -122,10 +122,10 @@ Public Class clsRCMOutputInfo
     ''' <summary>
     ''' キー項目を設定する.
     ''' </summary>
-    ''' <param name="_p_str_keyName">キーとなる項目名</param>
+    ''' <param name="p_str_keyName">キーとなる項目名</param>
     ''' <remarks></remarks>
-    Public Sub SetKeyName(ByVal _p_str_keyName As String)
-        _KEY_NAME = _p_str_keyName
+    Public Sub SetKeyName(ByVal p_str_keyName As String)
+        _KEY_NAME = p_str_keyName
     End Sub
 
     ''' <summary>
@@ -184,23 +184,23 @@ Public Class clsRCMOutputInfo
         Dim l_int_maxColumnCount As Integer
         Dim l_str_delimiter As String
 
-        Dim l_val_loopIndex As String
+        Dim l_str_sameDataHideRange As String
 
         If _SAME_DATA_HIDE_RANGE Is Nothing Then
             _SAME_DATA_HIDE_RANGE = ""
         End If
 
-        l_val_loopIndex = _SAME_DATA_HIDE_RANGE
+        l_str_sameDataHideRange = _SAME_DATA_HIDE_RANGE
 
         ' _RCM_CONFIG is used without a check, so SetRCMConfig must have been called before this.
         l_str_delimiter = _RCM_CONFIG.GetSettingInfo("frmRCMCustomize_samedataDisplayRangeDelimiter")
         ' Without the delimiter, IndexOf gives -1 and Substring(0) keeps the whole text, so a
         ' plain number such as 30 is read as the end.
-        l_int_delimiterPosition = l_val_loopIndex.IndexOf(l_str_delimiter)
+        l_int_delimiterPosition = l_str_sameDataHideRange.IndexOf(l_str_delimiter)
 
         '同一データ非表示範囲における:を取り除く.
         Dim l_str_returnMaxcolumnCount As String
-        l_str_returnMaxcolumnCount = l_val_loopIndex.Substring(l_int_delimiterPosition + 1)
+        l_str_returnMaxcolumnCount = l_str_sameDataHideRange.Substring(l_int_delimiterPosition + 1)
 
         'パースする.
         If l_str_returnMaxcolumnCount Is Nothing Then

@@ -10,7 +10,7 @@ Partial Public Class clsRcmTemplate
     ''' OpenRCMTemplate appends to this list without clearing it, so opening again on the same
     ''' instance adds the entries again.
     ''' </summary>
-    Private _CHANGE_COLOR_COLLUMN_INDEXES As New ArrayList
+    Private _CHANGE_COLOR_COLUMN_INDEXES As New ArrayList
     Private _SPECIAL_COLOR_CHANGE As String = ""
 
     Private _RCM_CONFIG As clsRcmConfig
@@ -141,14 +141,14 @@ Partial Public Class clsRcmTemplate
     ''' <returns>指定key対応の設定値</returns>
     ''' <remarks>key はconfigシートで定義されてます。</remarks>
     Public Function GetConfig(ByVal p_str_key As String) As String
-        Dim settinfo As String
+        Dim settingInfo As String
         ' Before a template is opened, every key returns an empty string.
         If _RCM_CONFIG IsNot Nothing Then
-            settinfo = _RCM_CONFIG.GetSettingInfo(p_str_key)
+            settingInfo = _RCM_CONFIG.GetSettingInfo(p_str_key)
         Else
-            settinfo = String.Empty
+            settingInfo = String.Empty
         End If
-        Return settinfo
+        Return settingInfo
     End Function
     Public Function GetConfig() As clsRcmConfig
 
@@ -213,7 +213,7 @@ Partial Public Class clsRcmTemplate
     Public Function GetSpecialColorChangeAdjust() As Integer
         Dim AlphabetStart As Char
         Dim AlphabetEnd As Char
-        Dim alphebetAdjust As Integer
+        Dim alphabetAdjust As Integer
         Dim errMsg As String = ""
         Dim startPositionString As String = ""
         Dim data As String = GetSpecialColorChangeData()
@@ -230,7 +230,7 @@ Partial Public Class clsRcmTemplate
         startPositionString = getInnerString(data, AlphabetStart, AlphabetEnd)
         If isOnlyNumber(startPositionString) Then
             Try
-                alphebetAdjust = Integer.Parse(startPositionString)
+                alphabetAdjust = Integer.Parse(startPositionString)
             Catch ex As FormatException
                 clsLogger.getInstance.WritLog(ex.ToString(), clsLogger.logMode._error)
                 errMsg = GetMessage("clsRcmTemplate_invalidControlstartPosition")
@@ -247,7 +247,7 @@ skip_sub:
             Throw New clsRcmInvalidSettingException(errMsg)
         End If
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
-        Return alphebetAdjust
+        Return alphabetAdjust
     End Function
     ''' <summary>
     ''' 色変更対象列を設定
@@ -289,7 +289,7 @@ skip_sub:
 
             after = data.Replace(before, addedChangeColorColumn)
             ' This stores the shifted values, as written to the sheet and read back on opening.
-            _CHANGE_COLOR_COLLUMN_INDEXES = adjustedColumns
+            _CHANGE_COLOR_COLUMN_INDEXES = adjustedColumns
             SetSpecialColorChangeData(after)
 
         End With
@@ -318,7 +318,7 @@ skip_sub:
         Dim i As Integer
 
         Dim isChangeColor As Boolean = False
-        With _CHANGE_COLOR_COLLUMN_INDEXES
+        With _CHANGE_COLOR_COLUMN_INDEXES
             For i = 0 To .Count - 1
                 ' Items are converted with CInt, so every entry must be numeric.
                 If CInt(.Item(i)) = p_int_columnNo Then
@@ -344,8 +344,8 @@ skip_sub:
         Dim sheetPositionY As Integer
         Dim srcControlExpressionDefault As String
 
-        Dim tmpKeyControlExpess As String
-        Dim tmpOtherControlExpess As String
+        Dim tmpKeyControlExpression As String
+        Dim tmpOtherControlExpression As String
 
         Dim retCTRL_EXPRESS As String
 
@@ -366,11 +366,11 @@ skip_sub:
             ' The text must hold "(Key=" followed by ",Other=", then "Other=" and a later ")".
             ' Otherwise IndexOf returns -1 and Substring throws. Other is taken between the last
             ' "Other=" and the last ")". For "(Key=◎,Other=○)" this gives Key "◎" and Other "○".
-            tmpOtherControlExpess = srcControlExpressionDefault.Substring(srcControlExpressionDefault.LastIndexOf("Other=") + Len("Other="), srcControlExpressionDefault.LastIndexOf(")") - (srcControlExpressionDefault.LastIndexOf("Other=") + Len("Other=")))
+            tmpOtherControlExpression = srcControlExpressionDefault.Substring(srcControlExpressionDefault.LastIndexOf("Other=") + Len("Other="), srcControlExpressionDefault.LastIndexOf(")") - (srcControlExpressionDefault.LastIndexOf("Other=") + Len("Other=")))
             ' Key is taken between the first "(Key=" and the first ",Other=".
-            tmpKeyControlExpess = srcControlExpressionDefault.Substring(srcControlExpressionDefault.IndexOf("(Key=") + Len("(Key="), srcControlExpressionDefault.IndexOf(",Other=") - (srcControlExpressionDefault.IndexOf("(Key=") + Len("(Key=")))
-            _RC_KEY_CONTROL_EXPRESSION = tmpKeyControlExpess
-            _RC_OTHER_CONTROL_EXPRESSION = tmpOtherControlExpess
+            tmpKeyControlExpression = srcControlExpressionDefault.Substring(srcControlExpressionDefault.IndexOf("(Key=") + Len("(Key="), srcControlExpressionDefault.IndexOf(",Other=") - (srcControlExpressionDefault.IndexOf("(Key=") + Len("(Key=")))
+            _RC_KEY_CONTROL_EXPRESSION = tmpKeyControlExpression
+            _RC_OTHER_CONTROL_EXPRESSION = tmpOtherControlExpression
         End If
         If (p_enum_CtrlExpress = RC_CONTROL_EXPRESSION.KEY_CONTROL) Then
             retCTRL_EXPRESS = _RC_KEY_CONTROL_EXPRESSION
@@ -425,8 +425,8 @@ skip_sub:
     Private Sub zSetChangeColorColumn()
         clsLogger.getInstance.WritLog(clsLogger.logMode._start)
 
-        Dim strCHANGE_COLOR_CLOUMN_INDEX As String
-        Dim haveSetChangeColumn As Boolean = True
+        Dim strCHANGE_COLOR_COLUMN_INDEX As String
+        Dim errorFlag As Boolean = True
 
 
         Dim specialColorChangeColumnStart As String = GetConfig("clsRcmTemplate_specialColorChangeColumnStart")
@@ -439,37 +439,37 @@ skip_sub:
         ' VB treats Nothing as equal to an empty string, so an empty cell also skips parsing
         ' without an exception.
         If data = Nothing Then
-            haveSetChangeColumn = False
+            errorFlag = False
             GoTo skip_sub
         End If
         ' If the key is missing from the cell, no columns are set and no exception is raised.
         Dim tempValue As Integer = data.IndexOf(key)
         If tempValue >= 0 Then
-            Dim changeColorStartColumkIndex As Integer = data.IndexOf(specialColorChangeColumnStart)
-            Dim changeColorEndColumkIndex As Integer = data.IndexOf(specialColorChangeColumnEnd)
+            Dim changeColorStartColumnIndex As Integer = data.IndexOf(specialColorChangeColumnStart)
+            Dim changeColorEndColumnIndex As Integer = data.IndexOf(specialColorChangeColumnEnd)
 
-            If (changeColorStartColumkIndex <> -1) And (changeColorEndColumkIndex <> -1) Then
+            If (changeColorStartColumnIndex <> -1) And (changeColorEndColumnIndex <> -1) Then
                 ' The +1 assumes the start marker is one character. Only the first occurrence of
                 ' each marker is used.
-                strCHANGE_COLOR_CLOUMN_INDEX = data.Substring(changeColorStartColumkIndex + 1, changeColorEndColumkIndex - (changeColorStartColumkIndex + 1))
+                strCHANGE_COLOR_COLUMN_INDEX = data.Substring(changeColorStartColumnIndex + 1, changeColorEndColumnIndex - (changeColorStartColumnIndex + 1))
                 ' The text is split on every character of the delimiter setting. Pieces that are
                 ' not only digits, such as blanks, are skipped.
-                changeColorColumnIndexes = strCHANGE_COLOR_CLOUMN_INDEX.Split(specialColorChangeColumnDelimiter.ToCharArray())
+                changeColorColumnIndexes = strCHANGE_COLOR_COLUMN_INDEX.Split(specialColorChangeColumnDelimiter.ToCharArray())
 
                 For Each changeColorColumnStringIndex As String In changeColorColumnIndexes
                     If isOnlyNumber(changeColorColumnStringIndex) Then
-                        _CHANGE_COLOR_COLLUMN_INDEXES.Add(CInt(changeColorColumnStringIndex))
-                        haveSetChangeColumn = False
+                        _CHANGE_COLOR_COLUMN_INDEXES.Add(CInt(changeColorColumnStringIndex))
+                        errorFlag = False
                     End If
                 Next
             End If
         Else
-            haveSetChangeColumn = False
+            errorFlag = False
         End If
 skip_sub:
         ' The exception is thrown only when the key is present but the markers are missing or no
         ' numeric column index is found.
-        If haveSetChangeColumn Then
+        If errorFlag Then
             Throw New clsRcmInvalidSettingException(GetMessage("clsRcmTemplate_changeColorSettingInvalid"))
         End If
 

@@ -8,7 +8,7 @@ Partial Public Class clsReportListTemplate
     Private _VersionSheetName As String = "Version"
     Private _Version As String
     Private _SpecialColorChangeCellPoint As Point = New Point()
-    Private _CHANGE_COLOR_COLLUMN_INDEXES As ArrayList = New ArrayList()
+    Private _CHANGE_COLOR_COLUMN_INDEXES As ArrayList = New ArrayList()
     Private _SPECIAL_COLOR_CHANGE As String = ""
     Private _RCM_CONFIG As clsRcmConfig
     Private _PATH As String
@@ -62,9 +62,9 @@ Partial Public Class clsReportListTemplate
     ''' special-flag column equals p_str_specialFlagName. The name is read where the two meet.
     ''' </summary>
     Private Function zGetSheetNameCommonProcess(ByVal p_str_specialFlagName As String) As String
-        Dim CURRANT_POSITION_CONFIG As Point = HorizontalDirectionPointSearch(_ConfigSheet, 1, 1, GetMessage("clsReportListTemplate_sheetName"))
+        Dim SHEETNAME_POSITION_CONFIG As Point = HorizontalDirectionPointSearch(_ConfigSheet, 1, 1, GetMessage("clsReportListTemplate_sheetName"))
         Dim SPECIALFLAG_POSITION_CONFIG As Point = SearchColumnDataPoint(_ConfigSheet, GetMessage("clsReportListTemplate_specialFlag"), p_str_specialFlagName, 1)
-        Dim retSheetName As String = GetCellStringValue(_ConfigSheet, SPECIALFLAG_POSITION_CONFIG.Y, CURRANT_POSITION_CONFIG.X)
+        Dim retSheetName As String = GetCellStringValue(_ConfigSheet, SPECIALFLAG_POSITION_CONFIG.Y, SHEETNAME_POSITION_CONFIG.X)
         Return retSheetName
     End Function
     Public Function GetVersionSheetName() As String
@@ -250,7 +250,7 @@ Partial Public Class clsReportListTemplate
         resultStr = resultStr.Replace(innerControl, replaceData)
 
         ' The cache keeps the adjusted numbers, as written to the sheet and read back on opening.
-        Me._CHANGE_COLOR_COLLUMN_INDEXES = adjustedColumns
+        Me._CHANGE_COLOR_COLUMN_INDEXES = adjustedColumns
 
         SetSpecialColorChangeData(resultStr)
         clsLogger.getInstance.WritLog(clsLogger.logMode._end)
@@ -273,7 +273,7 @@ Partial Public Class clsReportListTemplate
         Dim ret As Boolean = False
         Dim index As Integer
         Dim targetDataArr As ArrayList
-        targetDataArr = Me._CHANGE_COLOR_COLLUMN_INDEXES
+        targetDataArr = Me._CHANGE_COLOR_COLUMN_INDEXES
         For index = 0 To targetDataArr.Count - 1
             If CInt(targetDataArr(index)) = p_int_columnNo Then
                 ret = True
@@ -425,7 +425,7 @@ Partial Public Class clsReportListTemplate
                         controlnumber = iterator.Current
                         If IsOnlyNumber(controlnumber) Then
                             ' Numbers are appended to whatever the list already holds.
-                            Me._CHANGE_COLOR_COLLUMN_INDEXES.Add(CInt(controlnumber))
+                            Me._CHANGE_COLOR_COLUMN_INDEXES.Add(CInt(controlnumber))
                             errorFlag = False
                         End If
                     End While

@@ -100,7 +100,7 @@ Public Class clsRiskDictionary
         clsLogger.getInstance().WritLog(clsLogger.logMode._end)
     End Sub
 
-    Public Function exitControl(ByVal p_str_controlName As String) As Boolean
+    Public Function existControl(ByVal p_str_controlName As String) As Boolean
         Return Me._COLUMN_DEFINITION_HASH.Contains(p_str_controlName)
     End Function
 

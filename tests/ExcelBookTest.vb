@@ -63,7 +63,7 @@ Public Class ExcelBookTest
         Dim l_arr_cleared As Object(,) = _book.GetRangeArray("RCM", 5, 1, 5, 2)
         Assert.Equal({1, 1, 1, 2}, {l_arr_cleared.GetLowerBound(0), l_arr_cleared.GetUpperBound(0), l_arr_cleared.GetLowerBound(1), l_arr_cleared.GetUpperBound(1)})
         Assert.True(l_arr_cleared(1, 1) Is Nothing And l_arr_cleared(1, 2) Is Nothing)
-        Assert.Equal({2, 7, 1, 4}, {_book.GetAccessedMinRow("RCM"), _book.GetAccessedMaxRow("RCM"), _book.GetAccessdMinColumn("RCM"), _book.GetAccessdMaxColumn("RCM")})
+        Assert.Equal({2, 7, 1, 4}, {_book.GetAccessedMinRow("RCM"), _book.GetAccessedMaxRow("RCM"), _book.GetAccessedMinColumn("RCM"), _book.GetAccessedMaxColumn("RCM")})
 
         _book.SetCellFormatChar("RCM", 9, 1)
         _book.SetCellStringValue("RCM", 9, 1, "007")

@@ -57,8 +57,8 @@ Public Class WorkbookJobsTest
             l_riskDictionary.LoadColumnDefinition()
             Assert.Equal(3, l_riskDictionary.getColNoByControlName("Control"))
             Assert.Equal("Owner", l_riskDictionary.GetControlNameByColNo(5))
-            Assert.True(l_riskDictionary.exitControl("Risk"))
-            Assert.False(l_riskDictionary.exitControl("Owner2"))
+            Assert.True(l_riskDictionary.existControl("Risk"))
+            Assert.False(l_riskDictionary.existControl("Owner2"))
             Assert.Null(l_riskDictionary.GetControlNameByColNo(4))
         Finally
             l_riskDictionary.Close()
