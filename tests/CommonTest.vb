@@ -1,7 +1,7 @@
 Imports System.Globalization
 
 ''' <summary>
-''' The shared rules that the jobs rest on.
+''' The shared rules that the workbook classes rest on.
 ''' </summary>
 Public Class CommonTest
     Public Sub New()

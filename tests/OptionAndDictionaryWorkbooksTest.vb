@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The option control template, the maintenance option workbook and the risk dictionary.
 ''' </summary>
-Public Class WorkbookJobsTest
+Public Class OptionAndDictionaryWorkbooksTest
     Public Sub New()
         SetUpAsMain()
     End Sub
