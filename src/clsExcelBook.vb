@@ -1336,9 +1336,7 @@ Public Class clsExcelBook
 
         Finally       'ブックの解放
             If lObj_excelBook IsNot Nothing Then
-                If lObj_excelBook IsNot Nothing Then
-                    zComObjectRelease(lObj_excelBook)
-                End If
+                zComObjectRelease(lObj_excelBook)
             End If
 
         End Try
